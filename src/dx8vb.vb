@@ -131,7 +131,7 @@ Public Class D3DXMATH_VECTOR3
     ''' View, then Projection. Unproject runs the same chain in reverse.
     ''' </summary>
     Public Declare Unicode Sub D3DXVec3Project Lib "DX8VB.DLL" Alias "VB_D3DXVec3Project" (ByRef VOut As DxVBLibA.D3DVECTOR, ByRef V As DxVBLibA.D3DVECTOR, ByRef Viewport As DxVBLibA.D3DVIEWPORT8, ByRef Projection As DxVBLibA.D3DMATRIX, ByRef View As DxVBLibA.D3DMATRIX, ByRef World As DxVBLibA.D3DMATRIX)
-    Public Declare Unicode Sub D3DXVec3Scale Lib "DX8VB.DLL" Alias "VB_D3DXVec3Scale" (ByRef VOut As DxVBLibA.D3DVECTOR2, ByRef V1 As DxVBLibA.D3DVECTOR2, ByRef s As Single)
+    Public Declare Unicode Sub D3DXVec3Scale Lib "DX8VB.DLL" Alias "VB_D3DXVec3Scale" (ByRef VOut As DxVBLibA.D3DVECTOR, ByRef V1 As DxVBLibA.D3DVECTOR, ByRef s As Single)
     Public Declare Unicode Sub D3DXVec3Subtract Lib "DX8VB.DLL" Alias "VB_D3DXVec3Subtract" (ByRef VOut As DxVBLibA.D3DVECTOR, ByRef V1 As DxVBLibA.D3DVECTOR, ByRef V2 As DxVBLibA.D3DVECTOR)
     ''' <summary>
     ''' This returns a D3DVECTOR4 without dividing by w. TransformCoord divides by w, and
