@@ -23,6 +23,14 @@ int64_t D3DVertexBuffer8SetData(VERTEXBUFFER *vb, int64_t *offset, int64_t *size
     return 0;
 }
 
+/* Vector helpers, by value, so that an output may be an input. */
+
+static V3 sub(V3 a, V3 b) { return (V3){ a.x - b.x, a.y - b.y, a.z - b.z }; }
+static V3 cross(V3 a, V3 b) { return (V3){ a.y * b.z - a.z * b.y, a.z * b.x - a.x * b.z, a.x * b.y - a.y * b.x }; }
+static float dot(V3 a, V3 b) { return a.x * b.x + a.y * b.y + a.z * b.z; }
+static V3 lin(V3 a, float s, V3 b, float t) { return (V3){ a.x * s + b.x * t, a.y * s + b.y * t, a.z * s + b.z * t }; }
+static V3 normalize(V3 a) { return lin(a, 1 / sqrtf(dot(a, a)), a, 0); }
+
 /* Matrices */
 
 static void mul(M *o, const M *a, const M *b)
@@ -124,8 +132,9 @@ void VB_D3DXMatrixRotationQuaternion(M *o, V4 *q)
 
 void VB_D3DXMatrixRotationAxis(M *o, V3 *axis, float *angle)
 {
-    float s = sinf(*angle / 2) / sqrtf(axis->x * axis->x + axis->y * axis->y + axis->z * axis->z);
-    V4 q = { axis->x * s, axis->y * s, axis->z * s, cosf(*angle / 2) };
+    V3 n = normalize(*axis);
+    float s = sinf(*angle / 2);
+    V4 q = { n.x * s, n.y * s, n.z * s, cosf(*angle / 2) };
     VB_D3DXMatrixRotationQuaternion(o, &q);
 }
 
@@ -168,14 +177,6 @@ void VB_D3DXMatrixAffineTransformation(M *o, float *s, V3 *rotation_center, V4 *
     rotate_and_move(&r, rotation_center, q, t);
     *o = r;
 }
-
-/* Vector helpers, by value, so that an output may be an input. */
-
-static V3 sub(V3 a, V3 b) { return (V3){ a.x - b.x, a.y - b.y, a.z - b.z }; }
-static V3 cross(V3 a, V3 b) { return (V3){ a.y * b.z - a.z * b.y, a.z * b.x - a.x * b.z, a.x * b.y - a.y * b.x }; }
-static float dot(V3 a, V3 b) { return a.x * b.x + a.y * b.y + a.z * b.z; }
-static V3 lin(V3 a, float s, V3 b, float t) { return (V3){ a.x * s + b.x * t, a.y * s + b.y * t, a.z * s + b.z * t }; }
-static V3 normalize(V3 a) { return lin(a, 1 / sqrtf(dot(a, a)), a, 0); }
 
 /* Cameras. Each right-handed matrix is its left-handed twin with the third row negated. */
 
